@@ -141,13 +141,13 @@ Public Class UFExtractor
             Return UFE_STATUS.UFE_ERR_INVALID_IMAGE
         End If
 
-        Dim Size As Integer = HEADER_SIZE + GRID_SIZE * GRID_SIZE
+        Dim Blocks As Integer = GRID_SIZE * GRID_SIZE
+        Dim Size As Integer = HEADER_SIZE + Blocks
         If Template Is Nothing OrElse Template.Length < Size OrElse Me.TemplateSize < Size Then
             Return UFE_STATUS.UFE_ERR_TEMPLATE_SIZE
         End If
 
         Dim Height As Integer = Image.Length \ Width
-        Dim Blocks As Integer = GRID_SIZE * GRID_SIZE
         Dim Gxx(Blocks - 1), Gyy(Blocks - 1), Gxy(Blocks - 1), Count(Blocks - 1) As Double
         For y As Integer = 1 To Height - 2
             For x As Integer = 1 To Width - 2
