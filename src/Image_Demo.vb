@@ -38,7 +38,7 @@ Partial Public Class Image_Demo
     ''' <summary>
     ''' Loads a .bmp or .wsq file and extracts one template with the extractor's current settings.
     ''' TemplateSize is reset to 0 first. Qality is written only on success. Returns False after
-    ''' logging when the name is empty, loading fails or extraction fails.
+    ''' logging when the name is empty or neither .bmp nor .wsq, loading fails or extraction fails.
     ''' </summary>
     Public Function ExtractTemplate(ByRef Extractor As UFExtractor, ByRef Template() As Byte, ByRef TemplateSize As Integer, ByRef szFilename As String, ByRef Qality As Integer) As Boolean
 
@@ -57,12 +57,15 @@ Partial Public Class Image_Demo
             Return False
         End If
 
-        ' LastIndexOf is case-sensitive and only needs ".bmp" somewhere after the first character,
-        ' so "A.BMP" matches neither branch.
-        If szFilename.LastIndexOf(".bmp") > 0 Then
+        ' The extension matches in any case, which the dialog filter allows. LastIndexOf only needs
+        ' ".bmp" somewhere after the first character.
+        If szFilename.LastIndexOf(".bmp", StringComparison.OrdinalIgnoreCase) > 0 Then
             result = UFExtractor.LoadImageFromBMPFile(szFilename, Image, Width, Bpp)
-        ElseIf szFilename.LastIndexOf(".wsq") > 0 Then
+        ElseIf szFilename.LastIndexOf(".wsq", StringComparison.OrdinalIgnoreCase) > 0 Then
             result = UFExtractor.LoadImageFromWSQFile(szFilename, Image, Width, Bpp)
+        Else
+            tbxMessage.AppendText("error! image file is neither .bmp nor .wsq" + vbCrLf)
+            Return False
         End If
 
         If result = UFE_STATUS.UFE_OK Then
@@ -275,7 +278,7 @@ Partial Public Class Image_Demo
         ' and Button3 then use it.
         m_szFilename1 = dlg.FileName
 
-        If m_szFilename1.LastIndexOf(".bmp") > 0 Then
+        If m_szFilename1.LastIndexOf(".bmp", StringComparison.OrdinalIgnoreCase) > 0 Then
             result = UFExtractor.LoadImageFromBMPFile(dlg.FileName, Image1, Width, Bpp)
             If result = UFE_STATUS.UFE_OK Then
                 tbxMessage.AppendText("UFExtractor LoadImageFromBMPFile: OK" + vbCrLf)
@@ -286,7 +289,7 @@ Partial Public Class Image_Demo
             End If
         End If
 
-        If m_szFilename1.LastIndexOf(".wsq") > 0 Then
+        If m_szFilename1.LastIndexOf(".wsq", StringComparison.OrdinalIgnoreCase) > 0 Then
             result = UFExtractor.LoadImageFromWSQFile(dlg.FileName, Image1, Width, Bpp)
             If result = UFE_STATUS.UFE_OK Then
                 tbxMessage.AppendText("UFExtractor LoadImageFromWSQFile: OK" + vbCrLf)
@@ -304,7 +307,9 @@ Partial Public Class Image_Demo
         Dim r As Rectangle
         r = New Rectangle(0, 0, PictureBox1.Width, PictureBox1.Height)
         Try
-            UFExtractor.DrawImage(g, r, Image1, Width, Bpp)
+            If Image1 IsNot Nothing Then
+                UFExtractor.DrawImage(g, r, Image1, Width, Bpp)
+            End If
         Finally
             ' A Graphics from CreateGraphics must be disposed. Finally does so even if DrawImage
             ' throws.
@@ -406,8 +411,8 @@ Partial Public Class Image_Demo
     End Sub
 
     ''' <summary>
-    ''' Images are not cached. Every paint reloads both stored files from disk and draws each into
-    ''' its picture box.
+    ''' Images are not cached. Every paint reloads both stored files from disk and draws each that
+    ''' loads into its picture box.
     ''' </summary>
     Private Sub Image_Demo_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim Bpp1, Width1 As Integer
@@ -421,9 +426,9 @@ Partial Public Class Image_Demo
         ' A name that was never assigned compares equal to "", so a slot with no loaded file is
         ' skipped.
         If m_szFilename1 <> "" Then
-            If m_szFilename1.LastIndexOf(".bmp") > 0 Then
+            If m_szFilename1.LastIndexOf(".bmp", StringComparison.OrdinalIgnoreCase) > 0 Then
                 Result = UFExtractor.LoadImageFromBMPFile(m_szFilename1, Image1, Width1, Bpp1)
-            ElseIf m_szFilename1.LastIndexOf(".wsq") > 0 Then
+            ElseIf m_szFilename1.LastIndexOf(".wsq", StringComparison.OrdinalIgnoreCase) > 0 Then
                 Result = UFExtractor.LoadImageFromWSQFile(m_szFilename1, Image1, Width1, Bpp1)
             End If
 
@@ -432,16 +437,18 @@ Partial Public Class Image_Demo
             Dim r As Rectangle
             r = New Rectangle(0, 0, PictureBox1.Width, PictureBox1.Height)
             Try
-                UFExtractor.DrawImage(g, r, Image1, Width1, Bpp1)
+                If Result = UFE_STATUS.UFE_OK AndAlso Image1 IsNot Nothing Then
+                    UFExtractor.DrawImage(g, r, Image1, Width1, Bpp1)
+                End If
             Finally
                 g.Dispose()
             End Try
         End If
 
         If m_szFilename2 <> "" Then
-            If m_szFilename2.LastIndexOf(".bmp") > 0 Then
+            If m_szFilename2.LastIndexOf(".bmp", StringComparison.OrdinalIgnoreCase) > 0 Then
                 Result = UFExtractor.LoadImageFromBMPFile(m_szFilename2, Image2, Width2, Bpp2)
-            ElseIf m_szFilename2.LastIndexOf(".wsq") > 0 Then
+            ElseIf m_szFilename2.LastIndexOf(".wsq", StringComparison.OrdinalIgnoreCase) > 0 Then
                 Result = UFExtractor.LoadImageFromWSQFile(m_szFilename2, Image2, Width2, Bpp2)
             End If
 
@@ -450,7 +457,9 @@ Partial Public Class Image_Demo
             Dim r2 As Rectangle
             r2 = New Rectangle(0, 0, PictureBox3.Width, PictureBox3.Height)
             Try
-                UFExtractor.DrawImage(g2, r2, Image2, Width2, Bpp2)
+                If Result = UFE_STATUS.UFE_OK AndAlso Image2 IsNot Nothing Then
+                    UFExtractor.DrawImage(g2, r2, Image2, Width2, Bpp2)
+                End If
             Finally
                 g2.Dispose()
             End Try
@@ -479,7 +488,7 @@ Partial Public Class Image_Demo
         ' read it.
         m_szFilename2 = dlg.FileName
 
-        If m_szFilename2.LastIndexOf(".bmp") > 0 Then
+        If m_szFilename2.LastIndexOf(".bmp", StringComparison.OrdinalIgnoreCase) > 0 Then
             result = UFExtractor.LoadImageFromBMPFile(dlg.FileName, Image2, Width, Bpp)
             If result = UFE_STATUS.UFE_OK Then
                 tbxMessage.AppendText("UFExtractor LoadImageFromBMPFile: OK" + vbCrLf)
@@ -490,7 +499,7 @@ Partial Public Class Image_Demo
             End If
         End If
 
-        If m_szFilename2.LastIndexOf(".wsq") > 0 Then
+        If m_szFilename2.LastIndexOf(".wsq", StringComparison.OrdinalIgnoreCase) > 0 Then
             result = UFExtractor.LoadImageFromWSQFile(dlg.FileName, Image2, Width, Bpp)
             If result = UFE_STATUS.UFE_OK Then
                 tbxMessage.AppendText("UFExtractor LoadImageFromWSQFile: OK" + vbCrLf)
@@ -506,7 +515,9 @@ Partial Public Class Image_Demo
         Dim r As Rectangle
         r = New Rectangle(0, 0, PictureBox3.Width, PictureBox3.Height)
         Try
-            UFExtractor.DrawImage(g, r, Image2, Width, Bpp)
+            If Image2 IsNot Nothing Then
+                UFExtractor.DrawImage(g, r, Image2, Width, Bpp)
+            End If
         Finally
             g.Dispose()
         End Try

@@ -125,17 +125,22 @@ Public Class Image_DemoTests
 
     <Fact>
     Public Sub Image2Load_DrawsBitmap()
-        ClickAndChoose("Button6", Ridges("ridges.bmp", False))
+        ClickAndChoose("Button6", Ridges("RIDGES.BMP", False))
         Assert.EndsWith("UFExtractor LoadImageFromBMPFile: OK", Log().TrimEnd())
         Assert.True(Drawn("PictureBox3"))
     End Sub
 
     <Fact>
-    Public Sub Image1Extract_NeedsALoadedImage_ThenReportsQuality()
+    Public Sub Image1Extract_NeedsALoadedBmpOrWsq_ThenReportsQuality()
         Find(Of Button)("Button3").PerformClick()
         Assert.EndsWith("error! image file is empty", Log().TrimEnd())
 
-        ClickAndChoose("Button1", Ridges("ridges.bmp", False))
+        ClickAndChoose("Button1", Ridges("ridges.png", False))
+        Find(Of Button)("Button3").PerformClick()
+        Assert.EndsWith("error! image file is neither .bmp nor .wsq", Log().TrimEnd())
+
+        ClickAndChoose("Button1", Ridges("RIDGES.BMP", False))
+        Assert.True(Drawn("PictureBox1"))
         Find(Of Button)("Button3").PerformClick()
         Assert.Matches("Template extraction is succeeded. Enroll Quality: [1-9][0-9]*$", Log().TrimEnd())
     End Sub
@@ -178,7 +183,7 @@ Public Class Image_DemoTests
 
     <Fact>
     Public Sub Repaint_DrawsLoadedImagesAgain()
-        ClickAndChoose("Button1", Ridges("ridges.bmp", False))
+        ClickAndChoose("Button1", Ridges("RIDGES.BMP", False))
         ClickAndChoose("Button6", Ridges("across.bmp", True))
         Find(Of PictureBox)("PictureBox1").Refresh()
         Find(Of PictureBox)("PictureBox3").Refresh()
