@@ -37,10 +37,10 @@ Partial Public Class Image_Demo
 
     ''' <summary>
     ''' Loads a .bmp or .wsq file and extracts one template with the extractor's current settings.
-    ''' TemplateSize is reset to 0 first. Qality is written only on success. Returns False after
+    ''' TemplateSize is reset to 0 first. Quality is written only on success. Returns False after
     ''' logging when the name is empty or neither .bmp nor .wsq, loading fails or extraction fails.
     ''' </summary>
-    Public Function ExtractTemplate(ByRef Extractor As UFExtractor, ByRef Template() As Byte, ByRef TemplateSize As Integer, ByRef szFilename As String, ByRef Qality As Integer) As Boolean
+    Public Function ExtractTemplate(ByRef Extractor As UFExtractor, ByRef Template() As Byte, ByRef TemplateSize As Integer, ByRef szFilename As String, ByRef Quality As Integer) As Boolean
 
         Dim Image As Byte() = Nothing
         Dim Width As Integer
@@ -80,7 +80,7 @@ Partial Public Class Image_Demo
         result = Extractor.Extract(Image, Width, Bpp, 500, Template, TemplateSize, Enroll_Quality)
 
         If result = UFE_STATUS.UFE_OK Then
-            Qality = Enroll_Quality
+            Quality = Enroll_Quality
             tbxMessage.AppendText("UFE_Extract: OK" + vbCrLf)
         Else
             UFExtractor.GetErrorString(result, m_strError)
