@@ -44,7 +44,6 @@ Partial Public Class Image_Demo
 
         Dim Image As Byte() = Nothing
         Dim Width As Integer
-        Dim Height As Integer
         Dim Bpp As Integer
         Dim Enroll_Quality As Integer
         Dim result As UFE_STATUS
